@@ -1,0 +1,36 @@
+Imports System.Runtime.InteropServices
+
+<Guid("600FCB86-3BEE-40BD-BEDA-C43703E2D401")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+Public Interface IPipe
+
+  ''' <summary>
+  ''' Node is Object, so the compiler accepts any node here. ConnectionIdx is the pipe end, and
+  ''' NodeConnectionIdx the node side.
+  ''' </summary>
+  Sub Connect(ConnectionIdx As FlareSystemComServer.fntPipeEnd,
+              Node As Object,
+              NodeConnectionIdx As FlareSystemComServer.fntNodeEnd)
+
+  Sub Disconnect(ConnectionIdx As FlareSystemComServer.fntPipeEnd)
+
+  ''' <summary>
+  ''' Count defaults to 1, and the same default applies to DeleteFittingByName.
+  ''' </summary>
+  Sub AddFitting(FittingName As String, Optional Count As Integer = 1)
+
+  Sub DeleteAllFittings()
+
+  Sub DeleteFittingByIndex(FittingIndex As Integer)
+
+  Sub DeleteFittingByName(FittingName As String, Optional Count As Integer = 1)
+
+  Function GetFittingCount() As Integer
+
+  Function GetFittingName(FittingIndex As Integer) As String
+
+  Property UseFittings() As Boolean
+
+  ReadOnly Property PropertyNames() As String()
+
+End Interface

@@ -1,0 +1,24 @@
+Imports System.Runtime.InteropServices
+Imports System.ComponentModel
+
+''' <summary>
+''' The interface is dual, so member order fixes the vtable slots that early-bound clients call.
+''' </summary>
+<Guid("7D3A9F13-F705-46C9-B11A-6FE2AD45B592")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+<Description("Collection of IPipe")>
+Public Interface IPipes
+
+  ''' <summary>
+  ''' Omitted coordinates default to Single.Epsilon, not zero, so an explicit 0 stays
+  ''' distinguishable.
+  ''' </summary>
+  Sub Add(Optional Name As String = Nothing,
+          Optional Xcoordinate As Single = 1.401298E-45F,
+          Optional Ycoordinate As Single = 1.401298E-45F)
+
+  ReadOnly Property Count() As Integer
+
+  Sub Delete(What As Object)
+
+End Interface

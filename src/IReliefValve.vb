@@ -1,0 +1,21 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' The interface is dual, so member order fixes the vtable slots that early-bound clients call.
+''' </summary>
+<Guid("C6177043-DD42-413A-A031-E7AB5F4F3DF0")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+Public Interface IReliefValve
+
+  ''' <summary>
+  ''' ConnectionIdx picks the valve side and PipeConnectionIdx the pipe end being joined.
+  ''' </summary>
+  Sub Connect(ConnectionIdx As FlareSystemComServer.fntNodeEnd,
+              Pipe As IPipe,
+              PipeConnectionIdx As FlareSystemComServer.fntPipeEnd)
+
+  Sub Disconnect(ConnectionIdx As FlareSystemComServer.fntNodeEnd)
+
+  ReadOnly Property PropertyNames() As String()
+
+End Interface

@@ -1,0 +1,19 @@
+Imports System.Runtime.InteropServices
+Imports System.ComponentModel
+
+<Guid("B1A55255-F04A-49AE-8378-3B8872EB7588")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+<Description("Collection of IReliefValve")>
+Public Interface IReliefValves
+
+  ''' <summary>
+  ''' Omitted coordinates default to Single.Epsilon, not zero, so an explicit 0 stays
+  ''' distinguishable.
+  ''' </summary>
+  Sub Add(Optional Name As String = Nothing, Optional Xcoordinate As Single = 1.401298E-45F, Optional Ycoordinate As Single = 1.401298E-45F)
+
+  ReadOnly Property Count() As Integer
+
+  Sub Delete(What As Object)
+
+End Interface

@@ -1,0 +1,22 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' The interface is dual, so member order fixes the vtable slots that early-bound clients use.
+''' </summary>
+<Guid("74450B63-C655-4433-AEBA-78FAAEC025EB")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+Public Interface ITee
+
+  ''' <summary>
+  ''' ConnectionIdx is typed fntNodeEnd, not fntTeeEnd. The two enums share the values 0 to 2.
+  ''' </summary>
+  Sub Connect(ConnectionIdx As FlareSystemComServer.fntNodeEnd,
+              Pipe As IPipe,
+              PipeConnectionIdx As FlareSystemComServer.fntPipeEnd)
+
+  Sub Disconnect(ConnectionIdx As FlareSystemComServer.fntNodeEnd)
+
+
+  ReadOnly Property PropertyNames() As String()
+
+End Interface

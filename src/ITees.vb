@@ -1,0 +1,19 @@
+Imports System.Runtime.InteropServices
+Imports System.ComponentModel
+
+<Guid("6EE2CB09-FBB0-47F6-A218-F4CCE34A6796")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+<Description("Collection of ITee")>
+Public Interface ITees
+
+  ''' <summary>
+  ''' Omitted coordinates default to Single.Epsilon, not zero, so an explicit 0 stays
+  ''' distinguishable.
+  ''' </summary>
+  Sub Add(Optional Name As String = Nothing, Optional Xcoordinate As Single = 1.401298E-45F, Optional Ycoordinate As Single = 1.401298E-45F)
+
+  ReadOnly Property Count() As Integer
+
+  Sub Delete(What As Object)
+
+End Interface

@@ -1,0 +1,19 @@
+Imports System.Runtime.InteropServices
+Imports System.ComponentModel
+
+<Guid("46070326-E04A-4640-ACCE-9E76DC7B46A7")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+<Description("Collection of ITip")>
+Public Interface ITips
+
+  ''' <summary>
+  ''' Omitted coordinates default to Single.Epsilon, not zero, so an explicit 0 stays
+  ''' distinguishable.
+  ''' </summary>
+  Sub Add(Optional Name As String = Nothing, Optional Xcoordinate As Single = 1.401298E-45F, Optional Ycoordinate As Single = 1.401298E-45F)
+
+  ReadOnly Property Count() As Integer
+
+  Sub Delete(What As Object)
+
+End Interface

@@ -1,0 +1,22 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' The interface is dual, so member order fixes the vtable slots that early-bound clients call.
+''' </summary>
+<Guid("343334D2-0114-445E-A9ED-73A057F6743A")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+Public Interface IVerticalSeparator
+
+  ''' <summary>
+  ''' ConnectionIdx picks the separator side and PipeConnectionIdx the pipe end being joined.
+  ''' </summary>
+  Sub Connect(ConnectionIdx As FlareSystemComServer.fntNodeEnd,
+              Pipe As IPipe,
+              PipeConnectionIdx As FlareSystemComServer.fntPipeEnd)
+
+  Sub Disconnect(ConnectionIdx As FlareSystemComServer.fntNodeEnd)
+
+
+  ReadOnly Property PropertyNames() As String()
+
+End Interface

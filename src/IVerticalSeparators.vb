@@ -1,0 +1,22 @@
+Imports System.Runtime.InteropServices
+Imports System.ComponentModel
+
+''' <summary>
+''' This dual interface's member order fixes the vtable slots that early-bound clients call.
+''' </summary>
+<Guid("137F3E92-5357-4DB9-8D9F-C99D1964094F")>
+<InterfaceType(ComInterfaceType.InterfaceIsDual)>
+<Description("Collection of IVerticalSeparator")>
+Public Interface IVerticalSeparators
+
+  ''' <summary>
+  ''' Omitted coordinates default to Single.Epsilon, not zero, so an explicit 0 stays
+  ''' distinguishable.
+  ''' </summary>
+  Sub Add(Optional Name As String = Nothing, Optional Xcoordinate As Single = 1.401298E-45F, Optional Ycoordinate As Single = 1.401298E-45F)
+
+  ReadOnly Property Count() As Integer
+
+  Sub Delete(What As Object)
+
+End Interface
