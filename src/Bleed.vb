@@ -11,7 +11,7 @@ Friend Class Bleed
     ''' </summary>
     Public ReadOnly Property PropertyByName(ByVal What As System.String) As Object
         Get
-            Return Item(What)
+            Return Me.PropertyByNameInternal(What)
         End Get
     End Property
     Public ReadOnly Property PropertyNames() As String() Implements IBleed.PropertyNames

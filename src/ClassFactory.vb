@@ -23,7 +23,7 @@ Friend Class ApplicationClassFactory
         End If
 
         ' Check whether the application interface, IDispatch or IUnknown is requested.
-        If riid = New Guid("FBC32689-DF8E-4778-9E21-E521966C5970") _
+        If riid = New Guid(Guids.ApplicationInterfaceId) _
          OrElse riid = New Guid("00020400-0000-0000-C000-000000000046") _
          OrElse riid = New Guid("00000000-0000-0000-C000-000000000046") Then
 

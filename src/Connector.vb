@@ -13,7 +13,7 @@ Friend Class Connector
     ''' </summary>
     Public ReadOnly Property PropertyByName(ByVal What As System.String) As Object
         Get
-            Return Item(What)
+            Return Me.PropertyByNameInternal(What)
         End Get
     End Property
     Public ReadOnly Property PropertyNames() As String() Implements IConnector.PropertyNames

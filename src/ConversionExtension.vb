@@ -2,6 +2,7 @@ Module ConversionExtension
     ''' <summary>
     ''' Any node end other than upstream or downstream maps to connpNoDefinition.
     ''' </summary>
+    <Extension()>
     Public Function ToConnectionPosition(ByVal afntNodeEnd As FlareSystemComServer.fntNodeEnd) As FlarenetFramework.ConnectionPosition
         Select Case afntNodeEnd
             Case FlareSystemComServer.fntNodeEnd.fntDownstream
@@ -16,6 +17,7 @@ Module ConversionExtension
     ''' This has no Case Else. Any other value falls through and returns the enum's default, which
     ''' is zero.
     ''' </summary>
+    <Extension()>
     Public Function ToConnectionPosition(ByVal afntPipeEnd As FlareSystemComServer.fntPipeEnd) As FlarenetFramework.ConnectionPosition
         Select Case afntPipeEnd
             Case FlareSystemComServer.fntPipeEnd.fntDownstream

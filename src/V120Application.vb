@@ -276,7 +276,7 @@ Public Class V120Application
         Dim scens = FlarenetApplication.Instance.CurrentCase.GetScenarios().ToList()
 
         'Get the results of each scenario .....only those scenarios that have results i.e. not dirty
-        Dim RunnableScen As List(Of Scenario) = scens.FindAll(Function(scen As Scenario) Not scen.Dirty)
+        Dim RunnableScen As List(Of FlarenetFramework.Scenario) = scens.FindAll(Function(scen As FlarenetFramework.Scenario) Not scen.Dirty)
 
         'Create an AVCAData Block
         Dim xmlDoc As XDocument = New XDocument(
@@ -292,7 +292,7 @@ Public Class V120Application
                                                         New XAttribute("UnitSet", strUnits)
                                                         )
 
-        For Each scen As Scenario In RunnableScen
+        For Each scen As FlarenetFramework.Scenario In RunnableScen
             Dim scenResNode As XElement = New XElement("ScenarioResult", New XAttribute("Name", scen.Name))
 
             For Each res As Result In scen.Results()
