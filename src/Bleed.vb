@@ -7,9 +7,9 @@ Friend Class Bleed
         MyBase.New(frameworkBleed)
     End Sub
     ''' <summary>
-    ''' PropertyByName has no Implements clause, so a caller holding only an IBleed cannot reach it.
+    ''' Reads a property by name; a caller holding an IBleed reaches it too.
     ''' </summary>
-    Public ReadOnly Property PropertyByName(ByVal What As System.String) As Object
+    Public ReadOnly Property PropertyByName(ByVal What As System.String) As Object Implements IBleed.PropertyByName
         Get
             Return Me.PropertyByNameInternal(What)
         End Get

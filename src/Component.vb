@@ -20,7 +20,7 @@ Friend Class Component
 #Region " IComponent Interface "
 
     Public ReadOnly Property PropertyByName( _
-     ByVal What As String) As Object
+     ByVal What As String) As Object Implements IComponent.PropertyByName
         Get
             Return Me.PropertyByNameInternal(What)
         End Get

@@ -24,7 +24,7 @@ Friend Class Components : Inherits BaseObjectCollection(Of FlarenetFramework.Com
         [IF] = MyBase.DeleteInternal(What)
         Me.CurrentCase.CompManager.RemoveComponent(Me.CurrentCase.PropertySource, [IF].FrameworkObject)
     End Sub
-    Public Shadows ReadOnly Property Item(ByVal What As Object) As FlareSystemComServer.IComponent
+    Public Shadows ReadOnly Property Item(ByVal What As Object) As FlareSystemComServer.IComponent Implements FlareSystemComServer.IComponents.Item
         Get
             Return MyBase.ItemInternal(What)
         End Get

@@ -8,10 +8,9 @@ Friend Class Connector
         MyBase.New(frameworkConnector)
     End Sub
     ''' <summary>
-    ''' PropertyByName has no Implements clause, so a caller holding only an IConnector cannot reach
-    ''' it.
+    ''' Reads a property by name; a caller holding an IConnector reaches it too.
     ''' </summary>
-    Public ReadOnly Property PropertyByName(ByVal What As System.String) As Object
+    Public ReadOnly Property PropertyByName(ByVal What As System.String) As Object Implements IConnector.PropertyByName
         Get
             Return Me.PropertyByNameInternal(What)
         End Get

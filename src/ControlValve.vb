@@ -11,11 +11,10 @@ Friend Class ControlValve
 
 
     ''' <summary>
-    ''' Scen defaults to 0 and is passed through unchanged. PropertyByName has no Implements clause,
-    ''' so IControlValve callers cannot reach it.
+    ''' Scen defaults to 0 and is passed through unchanged. IControlValve callers reach it too.
     ''' </summary>
     Public Property PropertyByName(ByVal What As String _
-    , Optional ByVal Scen As Object = 0) As Object
+    , Optional ByVal Scen As Object = 0) As Object Implements IControlValve.PropertyByName
         Get
             ' CType throws InvalidCastException if Wrapper is not a ControlValveWrapper, and the
             ' setter does the same.

@@ -56,7 +56,7 @@ Partial Friend Class ControlValves
 
     ''' <summary>Gets an item from the collection.  What is either a string or an
     '''  integer and indicates the Name or Index of the item.</summary>
-    Public ReadOnly Property Item(ByVal What As Object) As IControlValve
+    Public ReadOnly Property Item(ByVal What As Object) As IControlValve Implements IControlValves.Item
         Get
             ' Returned as IControlValve so scripts see only the interface members.
             Return ItemInternal(What)

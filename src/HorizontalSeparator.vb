@@ -24,7 +24,7 @@ Friend Class HorizontalSeparator
     ''' </summary>
     Public Property PropertyByName( _
      ByVal What As String, _
-     Optional ByVal Scen As Object = Nothing) As Object
+     Optional ByVal Scen As Object = Nothing) As Object Implements IHorizontalSeparator.PropertyByName
         Get
             Return CType(Wrapper, FlarenetFramework.HorizontalSeparatorWrapper).PropertyValue(What, Scen)
         End Get

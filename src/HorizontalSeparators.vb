@@ -46,7 +46,7 @@ Partial Friend Class HorizontalSeparators
 
     ''' <summary>Gets an item from the collection.  What is either a string or an
     '''  integer and indicates the Name or Index of the item.</summary>
-    Public ReadOnly Property Item(ByVal What As Object) As IHorizontalSeparator
+    Public ReadOnly Property Item(ByVal What As Object) As IHorizontalSeparator Implements IHorizontalSeparators.Item
         Get
             ' Returned as IHorizontalSeparator so scripts see only the interface members.
             Return ItemInternal(What)

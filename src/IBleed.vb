@@ -13,4 +13,5 @@ Public Interface IBleed
     ''' </summary>
     Sub Connect(ByVal ConnectionIdx As fntNodeEnd, ByVal Pipe As IPipe, ByVal PipeConnectionIdx As fntPipeEnd)
     Sub Disconnect(ByVal ConnectionIdx As fntNodeEnd)
+    ReadOnly Property PropertyByName(ByVal What As String) As Object
 End Interface

@@ -14,4 +14,5 @@ Public Interface IBleeds
     ''' What takes the same forms as in the other collections: a position, a name or an object.
     ''' </summary>
     Sub Delete(ByVal What As Object)
+    ReadOnly Property Item(ByVal What As Object) As IBleed
 End Interface

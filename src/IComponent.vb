@@ -10,5 +10,6 @@ Public Interface IComponent
     Sub Clear()
     Function EstimateUnknown() As Boolean
     ReadOnly Property IsValid() As Boolean
+    ReadOnly Property PropertyByName(ByVal What As String) As Object
 
 End Interface

@@ -18,5 +18,6 @@ Public Interface IComponents
     ''' What is a component name, matched ignoring case, or an Integer ID.
     ''' </summary>
     Sub AddLibrary(ByVal What As Object)
+    ReadOnly Property Item(ByVal What As Object) As IComponent
 
 End Interface

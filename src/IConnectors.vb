@@ -14,4 +14,5 @@ Public Interface IConnectors
     ''' What identifies the connector by position, name or object.
     ''' </summary>
     Sub Delete(ByVal What As Object)
+    ReadOnly Property Item(ByVal What As Object) As IConnector
 End Interface

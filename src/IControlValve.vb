@@ -12,5 +12,6 @@ Public Interface IControlValve
     ''' </summary>
     Sub Connect(ByVal ConnectionIdx As fntNodeEnd, ByVal Pipe As IPipe, ByVal PipeConnectionIdx As fntPipeEnd)
     Sub Disconnect(ByVal ConnectionIdx As fntNodeEnd)
+    Property PropertyByName(ByVal What As String, Optional ByVal Scen As Object = 0) As Object
 
 End Interface

@@ -13,5 +13,6 @@ Public Interface IControlValves
     ''' What identifies the valve to delete by position, name or object.
     ''' </summary>
     Sub Delete(ByVal What As Object)
+    ReadOnly Property Item(ByVal What As Object) As IControlValve
 
 End Interface

@@ -12,5 +12,6 @@ Public Interface IHorizontalSeparator
     ''' </summary>
     Sub Connect(ByVal ConnectionIdx As fntNodeEnd, ByVal Pipe As IPipe, ByVal PipeConnectionIdx As fntPipeEnd)
     Sub Disconnect(ByVal ConnectionIdx As fntNodeEnd)
+    Property PropertyByName(ByVal What As String, Optional ByVal Scen As Object = Nothing) As Object
 
 End Interface

@@ -14,5 +14,6 @@ Public Interface IHorizontalSeparators
     ''' What identifies the separator to delete by position, name or object.
     ''' </summary>
     Sub Delete(ByVal What As Object)
+    ReadOnly Property Item(ByVal What As Object) As IHorizontalSeparator
 
 End Interface

@@ -14,5 +14,6 @@ Public Interface IOrificePlates
     ''' What identifies the plate to delete by position, name or object.
     ''' </summary>
     Sub Delete(ByVal What As Object)
+    ReadOnly Property Item(ByVal What As Object) As IOrificePlate
 
 End Interface

@@ -33,4 +33,6 @@ Public Interface IPipe
 
   ReadOnly Property PropertyNames() As String()
 
+  ReadOnly Property PropertyByName(What As String, Optional Scen As Object = 0, Optional Phase As Object = 0, Optional PipeEnd As Object = 0) As Object
+
 End Interface

@@ -21,4 +21,6 @@ Public Interface IPipes
 
   Sub Delete(What As Object)
 
+  ReadOnly Property Item(What As Object) As IPipe
+
 End Interface

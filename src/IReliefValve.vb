@@ -18,4 +18,6 @@ Public Interface IReliefValve
 
   ReadOnly Property PropertyNames() As String()
 
+  Property PropertyByName(What As String, Optional Scen As Object = 0) As Object
+
 End Interface

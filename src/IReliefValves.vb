@@ -16,4 +16,6 @@ Public Interface IReliefValves
 
   Sub Delete(What As Object)
 
+  ReadOnly Property Item(What As Object) As IReliefValve
+
 End Interface

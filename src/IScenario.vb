@@ -9,4 +9,6 @@ Public Interface IScenario
 
   ReadOnly Property PropertyNames() As String()
 
+  ReadOnly Property PropertyByName(What As String) As Object
+
 End Interface

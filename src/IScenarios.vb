@@ -22,4 +22,6 @@ Public Interface IScenarios
 
   Property ActiveScenario As IScenario
 
+  ReadOnly Property Item(What As Object) As IScenario
+
 End Interface

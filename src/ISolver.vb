@@ -15,4 +15,6 @@ Public Interface ISolver
 
   ReadOnly Property PropertyNames() As String()
 
+  ReadOnly Property PropertyByName(What As String) As Object
+
 End Interface

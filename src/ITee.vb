@@ -19,4 +19,6 @@ Public Interface ITee
 
   ReadOnly Property PropertyNames() As String()
 
+  ReadOnly Property PropertyByName(What As String) As Object
+
 End Interface

@@ -16,4 +16,6 @@ Public Interface ITees
 
   Sub Delete(What As Object)
 
+  ReadOnly Property Item(What As Object) As ITee
+
 End Interface

@@ -33,4 +33,6 @@ Public Interface ITip
 
   ReadOnly Property PropertyNames() As String()
 
+  ReadOnly Property PropertyByName(What As String) As Object
+
 End Interface

@@ -16,4 +16,6 @@ Public Interface ITips
 
   Sub Delete(What As Object)
 
+  ReadOnly Property Item(What As Object) As ITip
+
 End Interface

@@ -19,4 +19,6 @@ Public Interface IVerticalSeparator
 
   ReadOnly Property PropertyNames() As String()
 
+  Property PropertyByName(What As String, Optional Scen As Object = Nothing) As Object
+
 End Interface

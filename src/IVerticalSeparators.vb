@@ -19,4 +19,6 @@ Public Interface IVerticalSeparators
 
   Sub Delete(What As Object)
 
+  ReadOnly Property Item(What As Object) As IVerticalSeparator
+
 End Interface

@@ -19,7 +19,7 @@ Friend Class OrificePlate
 #Region " IOrificePlate Interface "
 
     Public ReadOnly Property PropertyByName( _
-     ByVal What As String) As Object
+     ByVal What As String) As Object Implements IOrificePlate.PropertyByName
         Get
             ' Goes through the base default property, so the name lookup is the wrapper's own.
             Return Me.PropertyByNameInternal(What)

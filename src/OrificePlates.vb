@@ -56,7 +56,7 @@ Partial Friend Class OrificePlates
 
     ''' <summary>Gets an item from the collection.  What is either a string or an
     '''  integer and indicates the Name or Index of the item.</summary>
-    Public ReadOnly Property Item(ByVal What As Object) As IOrificePlate
+    Public ReadOnly Property Item(ByVal What As Object) As IOrificePlate Implements IOrificePlates.Item
         Get
             ' Returned as IOrificePlate so scripts see only the interface members.
             Return ItemInternal(What)

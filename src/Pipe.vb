@@ -22,7 +22,7 @@ Friend Class Pipe
      ByVal What As String, _
      Optional ByVal Scen As Object = 0, _
      Optional ByVal Phase As Object = 0, _
-     Optional ByVal PipeEnd As Object = 0) As Object
+     Optional ByVal PipeEnd As Object = 0) As Object Implements IPipe.PropertyByName
         Get
             ' Phase and PipeEnd arrive from COM as Object and are forced to Integer; a value
             ' that cannot convert throws InvalidCastException. The wrapper takes PipeEnd
@@ -102,7 +102,7 @@ Friend Class Pipe
     Public Function GetFittingName(ByVal FittingIndex As Integer) As String _
      Implements IPipe.GetFittingName
 
-        Return FrameworkObject.Fittings(FittingIndex).ItemName
+        Return FrameworkObject.Fittings(FittingIndex - 1).ItemName
     End Function
 
     ''' <summary>Returns <c>true</c> if the pipe has fittings; setting it to <c>false</c> removes all fittings.</summary>

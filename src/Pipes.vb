@@ -60,7 +60,7 @@ Partial Friend Class Pipes
 
     ''' <summary>Gets an item from the collection.  What is either a string or an
     '''  integer and indicates the Name or Index of the item.</summary>
-    Public ReadOnly Property Item(ByVal What As Object) As IPipe
+    Public ReadOnly Property Item(ByVal What As Object) As IPipe Implements IPipes.Item
         Get
             ' Returned as IPipe so scripts see only the interface members.
             Return ItemInternal(What)

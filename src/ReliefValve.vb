@@ -19,7 +19,7 @@ Friend Class ReliefValve
 
     Public Property PropertyByName( _
      ByVal What As String, _
-     Optional ByVal Scen As Object = 0) As Object
+     Optional ByVal Scen As Object = 0) As Object Implements IReliefValve.PropertyByName
         Get
             ' Scen defaults to 0 here and is passed to the wrapper unchanged.
             Return CType(Wrapper, FlarenetFramework.ReliefValveWrapper).PropertyValue(What, Scen)

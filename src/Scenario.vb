@@ -19,7 +19,7 @@ Friend Class Scenario
 #Region " IScenario Interface "
 
     Public ReadOnly Property PropertyByName( _
-     ByVal What As String) As Object
+     ByVal What As String) As Object Implements IScenario.PropertyByName
         Get
             Return Me.PropertyByNameInternal(What)
         End Get

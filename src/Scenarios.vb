@@ -50,7 +50,7 @@ Friend Class Scenarios : Inherits BaseObjectCollection(Of FlarenetFramework.Scen
         [IF] = MyBase.DeleteInternal(What)
         Me.CurrentCase.ScenManager.RemoveScenario([IF].FrameworkObject)
     End Sub
-    Public Shadows ReadOnly Property Item(ByVal What As Object) As FlareSystemComServer.IScenario
+    Public Shadows ReadOnly Property Item(ByVal What As Object) As FlareSystemComServer.IScenario Implements FlareSystemComServer.IScenarios.Item
         Get
             Return MyBase.ItemInternal(What)
         End Get

@@ -21,7 +21,7 @@ Friend Class Solver
 #Region " ISolver Interface "
 
     Public ReadOnly Property PropertyByName( _
-     ByVal What As String) As Object
+     ByVal What As String) As Object Implements ISolver.PropertyByName
         Get
             Return Me.PropertyByNameInternal(What)
         End Get

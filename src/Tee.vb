@@ -18,7 +18,7 @@ Friend Class Tee
 #Region " ITee Interface "
 
     Public ReadOnly Property PropertyByName( _
-     ByVal What As String) As Object
+     ByVal What As String) As Object Implements ITee.PropertyByName
         Get
             ' Goes through the base default property, so the name lookup is the wrapper's own.
             Return Me.PropertyByNameInternal(What)

@@ -56,7 +56,7 @@ Partial Friend Class Tees
 
     ''' <summary>Gets an item from the collection.  What is either a string or an
     '''  integer and indicates the Name or Index of the item.</summary>
-    Public ReadOnly Property Item(ByVal What As Object) As ITee
+    Public ReadOnly Property Item(ByVal What As Object) As ITee Implements ITees.Item
         Get
             ' Returned as ITee so scripts see only the interface members.
             Return ItemInternal(What)

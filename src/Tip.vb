@@ -19,7 +19,7 @@ Friend Class Tip
 #Region " ITip Interface "
 
     Public ReadOnly Property PropertyByName( _
-     ByVal What As String) As Object
+     ByVal What As String) As Object Implements ITip.PropertyByName
         Get
             Return Me.PropertyByNameInternal(What)
         End Get

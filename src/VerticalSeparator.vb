@@ -24,7 +24,7 @@ Friend Class VerticalSeparator
     ''' </summary>
     Public Property PropertyByName( _
      ByVal What As String, _
-     Optional ByVal Scen As Object = Nothing) As Object
+     Optional ByVal Scen As Object = Nothing) As Object Implements IVerticalSeparator.PropertyByName
         Get
             Return CType(Wrapper, FlarenetFramework.VerticalSeparatorWrapper).PropertyValue(What, Scen)
         End Get

@@ -45,7 +45,7 @@ Partial Friend Class VerticalSeparators
 
     ''' <summary>Gets an item from the collection.  What is either a string or an
     '''  integer and indicates the Name or Index of the item.</summary>
-    Public ReadOnly Property Item(ByVal What As Object) As IVerticalSeparator
+    Public ReadOnly Property Item(ByVal What As Object) As IVerticalSeparator Implements IVerticalSeparators.Item
         Get
             ' Returned as IVerticalSeparator so scripts see only the interface members.
             Return ItemInternal(What)

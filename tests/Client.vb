@@ -33,3 +33,14 @@ Friend Module Client
         Return Path.Combine(Path.GetTempPath(), "fsc_" & Guid.NewGuid().ToString("N") & extension)
     End Function
 End Module
+
+Friend Module Results
+    ''' <summary>The pipes that GetAVCAXML lists for a scenario: those with a known mass flow.</summary>
+    Friend Function FedPipes(ByVal app As V120Application, Optional ByVal scenario As String = "Scenario 1") As String()
+        Dim file = app.GetAVCAXML()
+        Dim doc = XDocument.Load(file)
+        IO.File.Delete(file)
+        Return doc.Root.Elements("ScenarioResult").Where(Function(s) s.@Name = scenario).
+            Elements("PipeResult").Select(Function(p) p.@Name).ToArray()
+    End Function
+End Module
