@@ -35,6 +35,7 @@ Friend Class Components : Inherits BaseObjectCollection(Of FlarenetFramework.Com
     Public Sub AddHypothetical(ByVal Name As String) Implements FlareSystemComServer.IComponents.AddHypothetical
         Dim fwComp As FlarenetFramework.Component = New FlarenetFramework.Component(True, Name)
         Me.CurrentCase.CompManager.AddComponent(FlarenetFramework.Common.en_PropertySource.comp_Automatic, fwComp)
+        Me.InterfaceCollection.Add(Me.CreateInterfaceObject(fwComp))
     End Sub
     ''' <summary>
     ''' What is either a name, matched ignoring case, or an Integer ID. Nothing is added if a match
@@ -52,6 +53,7 @@ Friend Class Components : Inherits BaseObjectCollection(Of FlarenetFramework.Com
                 fwComp.ID = CLng(What)
             End If
             Me.CurrentCase.CompManager.AddComponent(FlarenetFramework.Common.en_PropertySource.comp_Automatic, fwComp)
+            Me.InterfaceCollection.Add(Me.CreateInterfaceObject(fwComp))
         End If
     End Sub
     Private Function CheckExistence(ByVal what As Object) As Boolean
