@@ -54,15 +54,11 @@ Friend Class CaseFile
     Friend Shared Function Read(ByVal fileName As String) As FlarenetCase
         Dim root = Open(fileName)
         Dim theCase As New FlarenetCase With {.Units = CType([Enum].Parse(GetType(Common.en_Units), root.@Units), Common.en_Units)}
-        Load(theCase, root, AllKinds)
         ReadBag(theCase.CurrentSolver, root.Element("Solver"))
         For Each e In root.Element("Scenarios").Elements()
             Dim s As New Scenario With {.Name = e.@Name, .Dirty = CBool(e.@Dirty)}
             theCase.GetScenarios().Add(s)
             If CBool(e.@Current) Then theCase.CurrentScenario = s
-            For Each v In e.Elements("Value")
-                s.SetValue(Find(theCase, v.@Kind, v.@Item), v.@Name, v.@Value)
-            Next
             For Each r In e.Elements("Result")
                 Dim res As New Result With {.SegmentName = r.@SegmentName}
                 Dim quantities = res.Quantities()
@@ -72,11 +68,13 @@ Friend Class CaseFile
                 s.Results.Add(res)
             Next
         Next
+        Load(theCase, root, AllKinds)
         Return theCase
     End Function
 
     ''' <summary>Puts the items of the given kinds into the case, updating one of the same kind and
-    ''' name rather than adding it twice, then restores their links.</summary>
+    ''' name rather than adding it twice, then restores their links and their values in the
+    ''' case's scenarios of the same names.</summary>
     Friend Shared Sub Load(ByVal theCase As FlarenetCase, ByVal root As XElement, ByVal kinds As IEnumerable(Of String))
         Dim loaded As New Dictionary(Of XElement, UnitOperationBase)
         For Each e In Items(root, kinds)
@@ -97,6 +95,12 @@ Friend Class CaseFile
             For Each c In entry.Key.Elements("Connection")
                 Dim other = TryCast(Find(theCase, c.@Kind, c.@To), UnitOperationBase)
                 If other IsNot Nothing Then entry.Value.AddConnection(ParsePosition(c.@Position), New ConnectionInfo(ParsePosition(c.@ToPosition), other))
+            Next
+        Next
+        For Each e In root.Element("Scenarios").Elements()
+            Dim s = theCase.GetScenarios().FirstOrDefault(Function(scen) String.Compare(scen.Name, e.@Name, True) = 0)
+            For Each v In e.Elements("Value").Where(Function(value) s IsNot Nothing AndAlso kinds.Contains(value.@Kind))
+                s.SetValue(Find(theCase, v.@Kind, v.@Item), v.@Name, v.@Value)
             Next
         Next
     End Sub
