@@ -90,8 +90,9 @@ Public Class SolverTests
             app.Solver.Halt()
             app.Solver.Start()
             Assert.False(app.Solver.IsActive)
-            Assert.Equal({"P1", "P2", "P3"}, FedPipes(app, app.Scenarios.Active))
-            app.Scenarios.Active = "Scenario 2"
+            ' The run cleared the Dirty flag that Start sets.
+            Assert.Equal({"Scenario 1"}, app.GetScenariosHavingResults())
+            Assert.Equal({"P1", "P2", "P3"}, FedPipes(app))
         Next
     End Sub
 End Class
