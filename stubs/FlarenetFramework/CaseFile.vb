@@ -63,7 +63,7 @@ Friend Class CaseFile
                 Dim res As New Result With {.SegmentName = r.@SegmentName}
                 Dim quantities = res.Quantities()
                 For Each q In r.Elements()
-                    quantities(q.@Name).Value = Double.Parse(q.@Value, CultureInfo.InvariantCulture)
+                    quantities(q.@Name).Value = Number(q.@Value)
                 Next
                 s.Results.Add(res)
             Next
