@@ -38,15 +38,15 @@ Friend Class Components : Inherits BaseObjectCollection(Of FlarenetFramework.Com
         Me.InterfaceCollection.Add(Me.CreateInterfaceObject(fwComp))
     End Sub
     ''' <summary>
-    ''' What is either a name, matched ignoring case, or an Integer ID. Nothing is added if a match
-    ''' already exists.
+    ''' What is either a name, matched ignoring case, or a numeric ID of any numeric type. Nothing is
+    ''' added if a match already exists.
     ''' </summary>
     Public Sub AddLibrary(ByVal What As Object) Implements FlareSystemComServer.IComponents.AddLibrary
         If Not Me.CheckExistence(What) Then
             Dim fwComp As FlarenetFramework.Component = Nothing
             If TypeOf What Is String Then
                 fwComp = New FlarenetFramework.Component(False, What.ToString)
-            ElseIf TypeOf What Is Integer Then
+            ElseIf IsNumeric(What) Then
                 ' A component chosen by ID is created without a name, and its ID is set
                 ' afterwards.
                 fwComp = New FlarenetFramework.Component(False, Nothing)
@@ -65,8 +65,8 @@ Friend Class Components : Inherits BaseObjectCollection(Of FlarenetFramework.Com
                     Found = True
                     Exit For
                 End If
-            ElseIf TypeOf what Is Integer Then
-                If C.ID.Equals(what) Then
+            ElseIf IsNumeric(what) Then
+                If C.ID = CLng(what) Then
                     Found = True
                     Exit For
                 End If

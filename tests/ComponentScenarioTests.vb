@@ -20,6 +20,12 @@ Public Class ComponentScenarioTests
         app.Components.Delete(app.Components.Item(1))
         Assert.Equal(0, app.Components.Count)
         Assert.Throws(Of ArgumentException)(Sub() app.Components.AddLibrary("Unobtainium"))
+
+        ' Script clients pass small numbers as Short or Double.
+        app.Components.AddLibrary(CShort(5))
+        app.Components.AddLibrary(CShort(5))
+        app.Components.AddLibrary(4.0)
+        Assert.Equal({"Propane", "Ethane"}, {app.Components.Item(1).PropertyByName("Name"), app.Components.Item(2).PropertyByName("Name")})
     End Sub
 
     <Fact>
