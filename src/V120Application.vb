@@ -70,7 +70,8 @@ Public Class V120Application
         XmlUtility.AddAllDatabaseConnections()
 
         ' This runs after all database connections are added, so the new case can load component
-        ' data. The wrappers stay Nothing until OpenModel or DoImport builds them.
+        ' data. The wrappers stay Nothing until OpenModel or DoImport builds them, or until RunModel
+        ' builds the solver's.
         FlarenetApplication.Instance.CreateNewCase(False)
     End Sub
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
@@ -132,9 +133,10 @@ Public Class V120Application
     End Sub
     <ComVisible(True)>
     Public Sub RunModel()
-        ' Nothing runs when no case exists. The solver wrapper is set only by OpenModel or
-        ' DoImport.
+        ' Nothing runs when no case exists. Before OpenModel or DoImport, the solver wrapper is
+        ' built here on the case that the constructor made.
         If FlarenetApplication.Instance.IsCaseExists Then
+            If Me.m_Solver Is Nothing Then Me.m_Solver = New Solver(FlarenetApplication.Instance.GetSolver())
             Me.m_Solver.Start()
         End If
     End Sub
@@ -398,8 +400,8 @@ Public Class V120Application
     End Property
 #End Region
     ''' <summary>
-    ''' These wrappers are assigned only in OpenModel and DoImport. Until then, the properties below
-    ''' return Nothing, or fail for the node properties.
+    ''' These wrappers are assigned in OpenModel and DoImport, and the solver also in RunModel. Until
+    ''' then, the properties below return Nothing, or fail for the node properties.
     ''' </summary>
     Private m_Nodes As Nodes
     Private m_Pipes As Pipes

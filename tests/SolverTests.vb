@@ -66,6 +66,13 @@ Public Class SolverTests
     End Sub
 
     <Fact>
+    Public Sub TheNewCaseRunsBeforeAnyModelIsOpened()
+        Dim app = NewApplication()
+        app.RunModel()
+        Assert.Equal({"Scenario 1"}, app.GetScenariosHavingResults())
+    End Sub
+
+    <Fact>
     Public Sub APipeNothingFeedsIsListedWithoutResultsAndReported()
         Dim app = BuildNetwork()
         Dim messages = FlarenetApplication.Instance.CurrentCase.ErrorMessageManager.Messages
