@@ -101,8 +101,8 @@ Public Class V120Application
 #Region "V120Application"
     <ComVisible(True)>
     Public Sub LaunchFlarenet(Optional ByVal fileName As String = "")
-        ' The framework is terminated before the desktop program starts. fileName is passed as its
-        ' command line and is empty by default.
+        ' The framework is terminated before the desktop program starts. fileName, quoted so that
+        ' spaces keep it whole, is passed as its one argument; it is empty by default.
         FlarenetApplication.Terminate(True)
 
         ' Path.ChangeExtension("NorneRex", "exe") gives "NorneRex.exe", which is looked for in the
@@ -110,7 +110,7 @@ Public Class V120Application
         Dim pathName As String = Path.ChangeExtension("NorneRex", "exe")
         pathName = Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location), pathName)
 
-        Process.Start(pathName, fileName)
+        Process.Start(pathName, If(String.IsNullOrEmpty(fileName), fileName, """" & fileName & """"))
     End Sub
     <ComVisible(True)>
     Public Sub Quit()

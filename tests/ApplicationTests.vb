@@ -7,7 +7,7 @@ Public Class ApplicationTests
     <Fact>
     Public Sub LaunchFlarenetEndsTheFrameworkAndStartsTheDesktopProgramWithTheFile()
         Dim app = OpenNewModel()
-        Dim model = TempFile(".fnwx")
+        Dim model = TempFile(" copy.fnwx")
         app.LaunchFlarenet(model)
         Assert.Null(app.GetScenariosHavingResults())
 

@@ -1,7 +1,7 @@
-' Stand-in for the desktop program that LaunchFlarenet starts: it appends the command line it was
-' given to NorneRex.log beside itself, and exits.
+' Stand-in for the desktop program that LaunchFlarenet starts: it appends the file it was given,
+' its first argument, to NorneRex.log beside itself, and exits.
 Module NorneRex
-    Sub Main()
-        IO.File.AppendAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NorneRex.log"), Command() & Environment.NewLine)
+    Sub Main(ByVal args As String())
+        IO.File.AppendAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NorneRex.log"), If(args.Length > 0, args(0), "") & Environment.NewLine)
     End Sub
 End Module
