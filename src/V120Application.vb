@@ -147,8 +147,8 @@ Public Class V120Application
 
     <ComVisible(True)>
     Public Function DoExport(ByVal exType As exportType, ByVal source As System.String, ByVal Definition As System.String, ByVal Flag As System.Int32) As System.Int32
-        ' Nothing assigns fail, so the result is 0 whenever the call returns. Any error reaches
-        ' the client as an exception.
+        ' The result is 0 on success and 1 when the file name has no extension, so nothing is
+        ' saved. Any other error reaches the client as an exception.
         Dim fail As Integer
 
         ' Relative paths are resolved against the server process's current directory. GetFullPath
@@ -193,9 +193,11 @@ Public Class V120Application
         Dim extension As String = Path.GetExtension(fileName)
 
         ' GetExtension keeps the leading dot, so "out.xlsx" passes ".xlsx". A file name with no
-        ' extension is never saved, and no error is raised.
+        ' extension is never saved, and the call fails.
         If (Not String.IsNullOrEmpty(extension)) Then
             exporter.Save(True, extension)
+        Else
+            fail = 1
         End If
 
         Return fail
