@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-<Guid("600FCB86-3BEE-40BD-BEDA-C43703E2D401")>
+<Guid(Guids.IPipeInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 Public Interface IPipe
 

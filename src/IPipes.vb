@@ -4,7 +4,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' The interface is dual, so member order fixes the vtable slots that early-bound clients call.
 ''' </summary>
-<Guid("7D3A9F13-F705-46C9-B11A-6FE2AD45B592")>
+<Guid(Guids.IPipesInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 <Description("Collection of IPipe")>
 Public Interface IPipes

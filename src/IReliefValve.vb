@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' The interface is dual, so member order fixes the vtable slots that early-bound clients call.
 ''' </summary>
-<Guid("C6177043-DD42-413A-A031-E7AB5F4F3DF0")>
+<Guid(Guids.IReliefValveInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 Public Interface IReliefValve
 

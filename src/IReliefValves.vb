@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
-<Guid("B1A55255-F04A-49AE-8378-3B8872EB7588")>
+<Guid(Guids.IReliefValvesInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 <Description("Collection of IReliefValve")>
 Public Interface IReliefValves

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
-<Guid("FD8B21E5-F918-4E5C-80AA-4FDD78CBC0C9")>
+<Guid(Guids.IScenariosInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 <Description("Collection of IScenario")>
 Public Interface IScenarios

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-<Guid("CDCA8995-7EEA-44F4-92FD-2025557CC594")>
+<Guid(Guids.ISolverInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 Public Interface ISolver
 

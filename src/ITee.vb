@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' The interface is dual, so member order fixes the vtable slots that early-bound clients use.
 ''' </summary>
-<Guid("74450B63-C655-4433-AEBA-78FAAEC025EB")>
+<Guid(Guids.ITeeInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 Public Interface ITee
 

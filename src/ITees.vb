@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
-<Guid("6EE2CB09-FBB0-47F6-A218-F4CCE34A6796")>
+<Guid(Guids.ITeesInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 <Description("Collection of ITee")>
 Public Interface ITees

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-<Guid("DCA281AF-7C5B-408F-A898-5B985A1D7E4D")>
+<Guid(Guids.ITipInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 Public Interface ITip
 

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
-<Guid("46070326-E04A-4640-ACCE-9E76DC7B46A7")>
+<Guid(Guids.ITipsInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 <Description("Collection of ITip")>
 Public Interface ITips

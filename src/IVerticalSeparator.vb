@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' The interface is dual, so member order fixes the vtable slots that early-bound clients call.
 ''' </summary>
-<Guid("343334D2-0114-445E-A9ED-73A057F6743A")>
+<Guid(Guids.IVerticalSeparatorInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 Public Interface IVerticalSeparator
 

@@ -4,7 +4,7 @@ Imports System.ComponentModel
 ''' <summary>
 ''' This dual interface's member order fixes the vtable slots that early-bound clients call.
 ''' </summary>
-<Guid("137F3E92-5357-4DB9-8D9F-C99D1964094F")>
+<Guid(Guids.IVerticalSeparatorsInterfaceId)>
 <InterfaceType(ComInterfaceType.InterfaceIsDual)>
 <Description("Collection of IVerticalSeparator")>
 Public Interface IVerticalSeparators

@@ -20,9 +20,9 @@ Public Class V120Application
     ' These  GUIDs provide the COM identity for this class 
     ' and its COM interfaces. If you change them, existing 
     ' clients will no longer be able to access the class.
-    Public Const ClassId As String = "FBC32689-DF8E-4778-9E21-E521966C5970"
-    Public Const InterfaceId As String = "CDDB4CC6-CE83-4E2E-9A26-21BAAE5151A1"
-    Public Const EventsId As String = "04769AF0-2736-4EF6-91E2-11444B81D5CC"
+    Public Const ClassId As String = Guids.ApplicationClassId
+    Public Const InterfaceId As String = Guids.ApplicationInterfaceId
+    Public Const EventsId As String = Guids.ApplicationEventsId
 #End Region
 
 #Region "COM Registration"
