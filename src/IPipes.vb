@@ -14,8 +14,8 @@ Public Interface IPipes
   ''' distinguishable.
   ''' </summary>
   Sub Add(Optional Name As String = Nothing,
-          Optional Xcoordinate As Single = 1.401298E-45F,
-          Optional Ycoordinate As Single = 1.401298E-45F)
+          Optional Xcoordinate As Single = Single.Epsilon,
+          Optional Ycoordinate As Single = Single.Epsilon)
 
   ReadOnly Property Count() As Integer
 

@@ -10,7 +10,7 @@ Public Interface IReliefValves
   ''' Omitted coordinates default to Single.Epsilon, not zero, so an explicit 0 stays
   ''' distinguishable.
   ''' </summary>
-  Sub Add(Optional Name As String = Nothing, Optional Xcoordinate As Single = 1.401298E-45F, Optional Ycoordinate As Single = 1.401298E-45F)
+  Sub Add(Optional Name As String = Nothing, Optional Xcoordinate As Single = Single.Epsilon, Optional Ycoordinate As Single = Single.Epsilon)
 
   ReadOnly Property Count() As Integer
 
