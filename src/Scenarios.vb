@@ -6,7 +6,7 @@ Friend Class Scenarios : Inherits BaseObjectCollection(Of FlarenetFramework.Scen
     Public Sub New(ByVal frameworkCase As FlarenetFramework.FlarenetCase)
         MyBase.New(frameworkCase)
     End Sub
-    Public Property [Active]() As String Implements FlareSystemComServer.IScenarios.Active
+    Public Property Active() As String Implements FlareSystemComServer.IScenarios.Active
         Get
             Return Me.CurrentCase.CurrentScenario.Name
         End Get

@@ -68,7 +68,7 @@ Friend Class Tip
     End Sub
 
     ''' <summary>Get curve molecular weight.</summary>
-    Public Property [CurveMolWt](ByVal Index As Integer) As Double _
+    Public Property CurveMolWt(ByVal Index As Integer) As Double _
      Implements ITip.CurveMolWt
 
         Get
@@ -82,7 +82,7 @@ Friend Class Tip
     End Property
 
     ''' <summary>Set dP curve x+y point.</summary>
-    Public Property [CurvePointMassFlow](ByVal Index As Integer, ByVal Which As Integer) As Double _
+    Public Property CurvePointMassFlow(ByVal Index As Integer, ByVal Which As Integer) As Double _
      Implements ITip.CurvePointMassFlow
 
         Get
@@ -97,7 +97,7 @@ Friend Class Tip
     End Property
 
     ''' <summary>Set dP curve x+y point.</summary>
-    Public Property [CurvePointPressureDrop](ByVal Index As Integer, ByVal Which As Integer) As Double _
+    Public Property CurvePointPressureDrop(ByVal Index As Integer, ByVal Which As Integer) As Double _
      Implements ITip.CurvePointPressureDrop
 
         Get
