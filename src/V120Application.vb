@@ -301,9 +301,9 @@ Public Class V120Application
 
             For Each res As Result In scen.Results()
 
-                ' A result whose mass flow equals -32767 gets no PipeResult. This element can
+                ' A result whose mass flow is unknown gets no PipeResult. This element can
                 ' therefore list fewer pipes than GetPipesInAScenario.
-                If res.MassFlow.Value <> -32767 Then
+                If res.MassFlow.Value <> fntVariableStatus.fntUnknownValue Then
                     Dim pipeResultNode = New XElement("PipeResult", New XAttribute("Name", res.SegmentName))
                     pipeResultNode.Add(New XElement("MassFlow", New XAttribute("Value", res.MassFlow.Value)))
                     pipeResultNode.Add(New XElement("MolarFlow", New XAttribute("Value", res.MolarFlow.Value)))
