@@ -18,11 +18,11 @@ Friend Class Components : Inherits BaseObjectCollection(Of FlarenetFramework.Com
     ''' What may be a 1-based Integer or Short position, or a component object from this collection.
     ''' </summary>
     Public Sub Delete(ByVal What As Object) Implements FlareSystemComServer.IComponents.Delete
-        Dim [IF] As FlareSystemComServer.Component
+        Dim removed As FlareSystemComServer.Component
         ' Removes the wrapper from both local lists first, then takes its framework object out of
         ' the component manager.
-        [IF] = MyBase.DeleteInternal(What)
-        Me.CurrentCase.CompManager.RemoveComponent(Me.CurrentCase.PropertySource, [IF].FrameworkObject)
+        removed = MyBase.DeleteInternal(What)
+        Me.CurrentCase.CompManager.RemoveComponent(Me.CurrentCase.PropertySource, removed.FrameworkObject)
     End Sub
     Public Shadows ReadOnly Property Item(ByVal What As Object) As FlareSystemComServer.IComponent Implements FlareSystemComServer.IComponents.Item
         Get

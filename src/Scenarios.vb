@@ -46,9 +46,9 @@ Friend Class Scenarios : Inherits BaseObjectCollection(Of FlarenetFramework.Scen
         End Get
     End Property
     Public Sub Delete(ByVal What As Object) Implements FlareSystemComServer.IScenarios.Delete
-        Dim [IF] As FlareSystemComServer.Scenario
-        [IF] = MyBase.DeleteInternal(What)
-        Me.CurrentCase.ScenManager.RemoveScenario([IF].FrameworkObject)
+        Dim removed As FlareSystemComServer.Scenario
+        removed = MyBase.DeleteInternal(What)
+        Me.CurrentCase.ScenManager.RemoveScenario(removed.FrameworkObject)
     End Sub
     Public Shadows ReadOnly Property Item(ByVal What As Object) As FlareSystemComServer.IScenario Implements FlareSystemComServer.IScenarios.Item
         Get

@@ -35,11 +35,11 @@ Friend MustInherit Class UnitOperationCollectionBase(Of TFramework As FlarenetFr
 
     End Sub
     Protected Overrides Function DeleteInternal(ByVal what As Object) As TInterface
-        Dim [IF] As TInterface = MyBase.DeleteInternal(what)
+        Dim removed As TInterface = MyBase.DeleteInternal(what)
         ' The local lists are trimmed first, then the framework object is removed from the
         ' unit-operation manager.
-        Me.CurrentCase.UnitOpManager.RemoveUnitOperationObject([IF].FrameworkObject)
-        Return [IF]
+        Me.CurrentCase.UnitOpManager.RemoveUnitOperationObject(removed.FrameworkObject)
+        Return removed
     End Function
     Protected Overrides ReadOnly Property ItemInternal(ByVal what As Object) As TInterface
         Get
