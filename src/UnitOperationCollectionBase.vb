@@ -26,7 +26,7 @@ Friend MustInherit Class UnitOperationCollectionBase(Of TFramework As FlarenetFr
 
     Protected Sub AddInternal(Optional ByVal name As String = Nothing, Optional ByVal xCoordinate As Single = Single.Epsilon, Optional ByVal yCoordinate As Single = Single.Epsilon)
 
-        'Creating the new componenent
+        ' Creates the new unit operation.
         Dim fwObj As TFramework = DirectCast(Me.CurrentCase.UnitOpManager.CreateNewUnitOperationObject(GetType(TFramework), name), TFramework)
         ' Both lists receive the new object together, so position i still pairs a framework object
         ' with its wrapper.
